@@ -307,6 +307,44 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Reads the party lookup blob from SETTINGXML and inserts one PartyLookups row per
+    ''' LookupObject, its LookupCode as Code and its LookupText as Name. A failed insert is logged
+    ''' and the loop goes on with the next lookup.
+    ''' </summary>
+    Public Sub ConvertPartyLookups(ByVal conSrc As OleDbConnection, ByVal conDest As OleDbConnection)
+        Dim comLookupSource As New OleDbCommand
+        Dim comLookupDest As New OleDbCommand
+
+        comLookupSource.Connection = conSrc
+        comLookupDest.Connection = conDest
+
+        comLookupSource.CommandText = "SELECT XMLDOCUMENT FROM SETTINGXML WHERE SETTINGNAME = ?"
+        comLookupSource.Parameters.AddWithValue("@SettingName", "empire.xml.lookup.party.PartyName")
+        Dim conv As New XmlConverter(CType(comLookupSource.ExecuteScalar(), Byte()))
+
+        comLookupDest.CommandText = "INSERT INTO PartyLookups ([Code], [Name]) VALUES (?, ?)"
+
+        For Each lookup As XElement In conv.Elements.Elements("LookupObject")
+            Dim strCode As String = lookup.Element("LookupCode").Value
+            Dim strName As String = lookup.Element("LookupText").Value
+
+            UpdateStatus("Converting party lookups " & strName, False)
+
+            comLookupDest.Parameters.Clear()
+            comLookupDest.Parameters.AddWithValue("@Code", strCode)
+            comLookupDest.Parameters.AddWithValue("@Name", strName)
+            Try
+                comLookupDest.ExecuteNonQuery()
+            Catch ex As Exception
+                WriteLogEntry("Exception occurred writing party lookup " & strName & ": " & ex.Message)
+            End Try
+        Next lookup
+
+        comLookupSource.Dispose()
+        comLookupDest.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' For each selected source document, parses its field XML, finds its DocID in the destination,
     ''' and stores one RelatedDocument row per related entry. There is no Try in this loop, so any
     ''' exception stops the run; documents processed before it have already been stored.
@@ -385,11 +423,11 @@ Partial Public Class frmMain
 
             docXmlconverter = New XmlConverter(dboXMLString)
 
-            Dim smartExport = From x In docXmlconverter.Elements.Elements("system").Elements Select fieldname = x.Element("fieldname").Value,
-                              fieldtype = x.Element("fieldtype").Value, fieldvalues = x.Element("fieldvalues").Elements
+            Dim smartExport = From x In docXmlconverter.Elements.Elements("system").Elements Select fieldname = x.Attribute("fieldname").Value,
+                              fieldtype = x.Attribute("fieldtype").Value, fieldvalues = x.Elements("fieldvalue")
 
-            Dim userExport = From x In docXmlconverter.Elements.Elements("user").Elements Select fieldname = x.Element("fieldname").Value,
-                             fieldtype = x.Element("fieldtype").Value, fieldvalues = x.Element("fieldvalues").Elements
+            Dim userExport = From x In docXmlconverter.Elements.Elements("user").Elements Select fieldname = x.Attribute("fieldname").Value,
+                             fieldtype = x.Attribute("fieldtype").Value, fieldvalues = x.Elements("fieldvalue")
 
             ClearVariables()
             dirtyDocfieldList = New List(Of DirtyDocumentField)
