@@ -71,9 +71,7 @@ Partial Public Class frmMain
         Dim date1 As String
         Dim pagecount As Integer
         Dim docnumformatted As String
-        Dim docData() As Byte
         Dim dumpedDoc As DirtyDocument
-        Dim fdi As DirtyDocumentField
         Dim defTitle As String
         Dim grantor As String
         Dim grantee As String
@@ -137,42 +135,9 @@ Partial Public Class frmMain
             dtCreated = DateValue(reader("CREATEDATE")) & " " & TimeValue(reader("CREATEDATE"))
             dtModified = DateValue(reader("MODIFICATIONDATE")) & " " & TimeValue(reader("MODIFICATIONDATE"))
 
-            'Retrieve all of the binary data from both tables
-            sqlcmd = "SELECT DOCUMENTDATA FROM DOCUMENTDATA WHERE DOCUMENTID = ? UNION SELECT DOCUMENTDATA FROM DOCUMENTDATA2 WHERE DOCUMENTID = ?;"
-            selDataCmd.CommandText = sqlcmd
-            selDataCmd.Parameters.Clear()
-            selDataCmd.Parameters.AddWithValue("@DocumentID", attachID)
-            selDataCmd.Parameters.AddWithValue("@DocumentID2", attachID)
-            docData = DirectCast(selDataCmd.ExecuteScalar, Byte())
-            Dim domConverter As New XmlConverter(docData)
-
-            'Read the system section of the xml
-            Dim sysrecords = From rec In domConverter.Elements.Elements("system").Elements()
-                             Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
-
-            'Read the user section of the xml
-            Dim queryObject = From rec In domConverter.Elements.Elements("user").Elements()
-                              Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
-
             ClearVariables()
 
-            Dim dirtyDocFields As New List(Of DirtyDocumentField)
-
-            For Each rec In sysrecords.Union(queryObject)
-
-                fdi = New DirtyDocumentField
-                fdi.DataType = fdi.ConvertDataType(rec.fieldtype)
-                fdi.FieldName = rec.fieldname
-
-                For Each list As XElement In rec.fieldvalues
-                    fdi.Values.Add(CStr(list))
-                Next
-
-                dirtyDocFields.Add(fdi)
-
-            Next
-
-            dumpedDoc = DocumentXmlCleaner.Clean(dirtyDocFields)
+            dumpedDoc = ReadDirtyDocument(selDataCmd, attachID)
 
             book = String.Empty
             page = String.Empty
@@ -1047,5 +1012,176 @@ Partial Public Class frmMain
 
     End Sub
 
+
+    ''' <summary>
+    ''' Reads a document's DOCUMENTDATA blob from either table and cleans its fields into a
+    ''' DirtyDocument.
+    ''' </summary>
+    Private Function ReadDirtyDocument(ByVal selDataCmd As OleDbCommand, ByVal attachID As String) As DirtyDocument
+        Dim sqlcmd As String
+        Dim docData() As Byte
+        Dim fdi As DirtyDocumentField
+
+        'Retrieve all of the binary data from both tables
+        sqlcmd = "SELECT DOCUMENTDATA FROM DOCUMENTDATA WHERE DOCUMENTID = ? UNION SELECT DOCUMENTDATA FROM DOCUMENTDATA2 WHERE DOCUMENTID = ?;"
+        selDataCmd.CommandText = sqlcmd
+        selDataCmd.Parameters.Clear()
+        selDataCmd.Parameters.AddWithValue("@DocumentID", attachID)
+        selDataCmd.Parameters.AddWithValue("@DocumentID2", attachID)
+        docData = DirectCast(selDataCmd.ExecuteScalar, Byte())
+        Dim domConverter As New XmlConverter(docData)
+
+        'Read the system section of the xml
+        Dim sysrecords = From rec In domConverter.Elements.Elements("system").Elements()
+                         Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
+
+        'Read the user section of the xml
+        Dim queryObject = From rec In domConverter.Elements.Elements("user").Elements()
+                          Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
+
+        Dim dirtyDocFields As New List(Of DirtyDocumentField)
+
+        For Each rec In sysrecords.Union(queryObject)
+
+            fdi = New DirtyDocumentField
+            fdi.DataType = fdi.ConvertDataType(rec.fieldtype)
+            fdi.FieldName = rec.fieldname
+
+            For Each list As XElement In rec.fieldvalues
+                fdi.Values.Add(CStr(list))
+            Next
+
+            dirtyDocFields.Add(fdi)
+
+        Next
+
+        Return DocumentXmlCleaner.Clean(dirtyDocFields)
+    End Function
+
+    ''' <summary>
+    ''' The DirtyDocument members of a marriage license application, each written to the
+    ''' MarriageApplications column of its name.
+    ''' </summary>
+    Private Const MARRIAGE_MEMBERS As String = "CeremonyDate RecordingCountyName CeremonyType AreApplicantsRelated HowRelated " &
+        "GroomFirstName GroomMiddleName GroomLastName BrideFirstName BrideMiddleName BrideLastName BrideLastNameAtBirth " &
+        "GroomSSN BrideSSN GroomStreetAddress BrideStreetAddress GroomCity BrideCity GroomState BrideState GroomZip BrideZip " &
+        "GroomPOB BridePOB GroomDOB BrideDOB GroomDivorceDate BrideDivorceDate GroomProofType BrideProofType " &
+        "GroomBirthCity GroomBirthState BrideBirthCity BrideBirthState GroomCourtType BrideCourtType " &
+        "GroomDivorcePlace BrideDivorcePlace GroomOtherSpecify BrideOtherSpecify GroomEndReasonID BrideEndReason " &
+        "GroomFatherName GroomMotherName GroomGuardianName BrideFatherName BrideMotherName BrideGuardianName " &
+        "GroomFatherCity GroomFatherState GroomMotherCity GroomMotherState GroomGuardianCity GroomGuardianState " &
+        "BrideFatherCity BrideFatherState BrideMotherCity BrideMotherState BrideGuardianCity BrideGuardianState"
+
+    ''' <summary>
+    ''' Writes one MarriageApplications row per marriage license application, the DOCUMENT rows that
+    ''' ConvertDocs leaves out. The start ID and quantity boxes limit them as they do documents.
+    ''' </summary>
+    Public Sub ConvertMarriageApps(ByVal conSrc As OleDbConnection, ByVal conDest As OleDbConnection)
+        Dim srcCmd As New OleDbCommand
+        Dim selDataCmd As New OleDbCommand
+        Dim desCmd As New OleDbCommand
+        Dim reader As OleDbDataReader
+        Dim members As String() = MARRIAGE_MEMBERS.Split(" "c)
+        Dim queryID As String = String.Empty
+        Dim qty As String = txtQty.Text & String.Empty
+
+        srcCmd.Connection = conSrc
+        selDataCmd.Connection = conSrc
+        desCmd.Connection = conDest
+
+        srcCmd.Parameters.AddWithValue("@Format", "application/idoc%MA")
+        srcCmd.Parameters.AddWithValue("@Title", "TN%")
+        If Not String.IsNullOrEmpty(txtStartID.Text) Then
+            queryID = "AND DOCUMENTID >= ? "
+            srcCmd.Parameters.AddWithValue("@StartID", txtStartID.Text)
+        End If
+
+        If qty = "ALL" Or qty = "all" Or qty = "*" Then qty = String.Empty
+        If Not String.IsNullOrEmpty(qty) Then qty = " Top " & Integer.Parse(qty).ToString()
+
+        srcCmd.CommandText = "SELECT" & qty & " * FROM DOCUMENT WHERE DOCUMENTFORMAT LIKE ? AND DOCUMENTTITLE NOT LIKE ? " & queryID & "ORDER BY DOCUMENTID"
+        desCmd.CommandText = "INSERT INTO MarriageApplications ([DocNumber], [" & String.Join("], [", members) & "]) VALUES (?" & String.Concat(Enumerable.Repeat(", ?", members.Length)) & ")"
+
+        reader = srcCmd.ExecuteReader
+
+        Do While reader.Read
+            Dim application As DirtyDocument = ReadDirtyDocument(selDataCmd, reader("DOCUMENTID") & String.Empty)
+
+            UpdateStatus("Converting marriage license application " & application.ExternalId, False)
+            If Not String.IsNullOrEmpty(application.ErrorLog) Then
+                WriteLogEntry(application.ExternalId & "> " & application.ErrorLog)
+            End If
+
+            desCmd.Parameters.Clear()
+            desCmd.Parameters.AddWithValue("@DocNumber", application.ExternalId & String.Empty)
+            For Each member As String In members
+                desCmd.Parameters.AddWithValue("@" & member, If(CallByName(application, member, CallType.Get), DBNull.Value))
+            Next
+
+            Try
+                desCmd.ExecuteNonQuery()
+            Catch ex As Exception
+                WriteLogEntry(application.ExternalId & "> could not write marriage license application. Exception: " & ex.Message)
+            End Try
+        Loop
+
+        reader.Close()
+        srcCmd.Dispose()
+        selDataCmd.Dispose()
+        desCmd.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the image of every ConversionKey row, the file named by its AttachmentID in the source
+    ''' images folder, into a folder named by its DocID in the destination images folder. The image
+    ''' options copy over an existing file, copy but leave an existing file as it is, or move.
+    ''' </summary>
+    Public Sub ConvertAllImages(ByVal conSrc As OleDbConnection, ByVal conDest As OleDbConnection)
+        Dim desCmd As New OleDbCommand
+        Dim reader As OleDbDataReader
+        Dim srcFolder As String = txtSrcImages.Text
+        Dim destFolder As String
+
+        If srcFolder.EndsWith("\") = False Then srcFolder = srcFolder & "\"
+
+        desCmd.Connection = conDest
+        desCmd.CommandText = "SELECT OptionValue FROM Options WHERE OptionKey = ?"
+        desCmd.Parameters.AddWithValue("@OptionKey", "resource_path")
+        destFolder = desCmd.ExecuteScalar & "\Images\"
+
+        desCmd.CommandText = "SELECT DocID, AttachmentID FROM ConversionKey"
+        desCmd.Parameters.Clear()
+        reader = desCmd.ExecuteReader
+
+        Do While reader.Read
+            Dim attachID As String = reader("AttachmentID") & String.Empty
+            Dim docFolder As String = destFolder & reader("DocID") & "\"
+            Dim images As String() = Directory.GetFiles(srcFolder, attachID & ".*")
+
+            UpdateStatus("Converting image " & attachID, False)
+
+            If images.Length = 0 Then
+                WriteLogEntry(attachID & "> image not found in " & srcFolder)
+                Continue Do
+            End If
+
+            Dim target As String = docFolder & Path.GetFileName(images(0))
+            Try
+                Directory.CreateDirectory(docFolder)
+                If radMove.Checked Then
+                    File.Move(images(0), target)
+                ElseIf radCopySkip.Checked And File.Exists(target) Then
+                    WriteLogEntry(attachID & "> skipping existing image " & target)
+                Else
+                    File.Copy(images(0), target, True)
+                End If
+            Catch ex As Exception
+                WriteLogEntry(attachID & "> could not put image " & images(0) & " into " & docFolder & ": " & ex.Message)
+            End Try
+        Loop
+
+        reader.Close()
+        desCmd.Dispose()
+    End Sub
 
 End Class
