@@ -1154,14 +1154,15 @@ Partial Public Class frmMain
         reader = desCmd.ExecuteReader
 
         Do While reader.Read
+            Dim docID As String = reader("DocID") & String.Empty
             Dim attachID As String = reader("AttachmentID") & String.Empty
-            Dim docFolder As String = destFolder & reader("DocID") & "\"
+            Dim docFolder As String = destFolder & docID & "\"
             Dim images As String() = Directory.GetFiles(srcFolder, attachID & ".*")
 
             UpdateStatus("Converting image " & attachID, False)
 
             If images.Length = 0 Then
-                WriteLogEntry(attachID & "> image not found in " & srcFolder)
+                WriteLogEntry(docID & "> image " & attachID & " not found in " & srcFolder)
                 Continue Do
             End If
 
@@ -1171,12 +1172,12 @@ Partial Public Class frmMain
                 If radMove.Checked Then
                     File.Move(images(0), target)
                 ElseIf radCopySkip.Checked And File.Exists(target) Then
-                    WriteLogEntry(attachID & "> skipping existing image " & target)
+                    WriteLogEntry(docID & "> skipping existing image " & target)
                 Else
                     File.Copy(images(0), target, True)
                 End If
             Catch ex As Exception
-                WriteLogEntry(attachID & "> could not put image " & images(0) & " into " & docFolder & ": " & ex.Message)
+                WriteLogEntry(docID & "> could not put image " & images(0) & " into " & docFolder & ": " & ex.Message)
             End Try
         Loop
 

@@ -100,6 +100,7 @@ Namespace Global.Atalasoft.Imaging.Codec.Tiff
         Public Sub Save(ByVal filename As String)
             Dim ms As New MemoryStream
             ms.Write(mData, 0, mData.Length)
+            ms.Position = 0
 
             Using tif As BitMiracle.LibTiff.Classic.Tiff = Open("r+", ms)
                 For i As Short = 0 To CShort(Images.Count - 1)
