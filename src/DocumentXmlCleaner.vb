@@ -10,8 +10,8 @@ Imports ConversionStorage.Domain
 ''' </summary>
 Public Class DocumentXmlCleaner
 
-    Public Const GRANTOR_PARTY As Integer = 1
-    Public Const GRANTEE_PARTY As Integer = 2
+    Private Const GRANTOR_PARTY As Integer = 1
+    Private Const GRANTEE_PARTY As Integer = 2
 
     ''' <summary>
     ''' The source field names that differ from their DirtyDocument property, as GetVariable maps them.

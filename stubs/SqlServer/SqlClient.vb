@@ -8,7 +8,9 @@ Namespace Global.System.Data.SqlClient
     End Class
 
     Public Class SqlCommand
-        Inherits OleDb.OleDbCommand
+        Inherits ComponentModel.Component
+
+        Public Property Connection As SqlConnection
     End Class
 
 End Namespace
