@@ -174,106 +174,111 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
         SetFormState(False)
 
-        ' Append mode keeps earlier runs in the same log.txt, and each run is bracketed by its
-        ' begin and end entries.
-        mLogFile = New IO.FileStream(LogLoc & "log.txt", IO.FileMode.Append)
-        mLogWriter = New IO.StreamWriter(mLogFile)
+        ' A failed step or connection still closes the log and the connections and gives the form
+        ' back before the exception goes on.
+        Try
+            ' Append mode keeps earlier runs in the same log.txt, and each run is bracketed by its
+            ' begin and end entries.
+            mLogFile = New IO.FileStream(LogLoc & "log.txt", IO.FileMode.Append)
+            mLogWriter = New IO.StreamWriter(mLogFile)
 
-        WriteLogEntry("Begin conversion [" & Now.ToShortDateString & " " & Now.ToLongTimeString & "]")
+            WriteLogEntry("Begin conversion [" & Now.ToShortDateString & " " & Now.ToLongTimeString & "]")
 
-        'Open the database connections
-        sqlSrc.ConnectionString = SrcFnStr
-        sqlSrc.Open()
-        sqlDest.ConnectionString = destSTR
-        sqlDest.Open()
+            'Open the database connections
+            sqlSrc.ConnectionString = SrcFnStr
+            sqlSrc.Open()
+            sqlDest.ConnectionString = destSTR
+            sqlDest.Open()
 
-        ' Instruments are written through DataController rather than through sqlDest, so it needs
-        ' its own destination connection string before any step runs.
-        ConversionStorage.DataController.CreateConnectionString(txtDestServer.Text, txtDestDatabase.Text)
+            ' Instruments are written through DataController rather than through sqlDest, so it needs
+            ' its own destination connection string before any step runs.
+            ConversionStorage.DataController.CreateConnectionString(txtDestServer.Text, txtDestDatabase.Text)
 
-        'Insert the customers
-        If chkCust.Checked Then
-            WriteLogEntry("Converting customers...")
-            ConvertCust(sqlSrc, sqlDest)
-        End If
-
-        'Insert the party lookups
-        If chkPartyLookup.Checked Then
-            WriteLogEntry("Converting party lookups...")
-            ConvertPartyLookups(sqlSrc, sqlDest)
-        End If
-
-
-        'Insert the users
-        If chkUsers.Checked Then
-            WriteLogEntry("Converting users...")
-            ConvertUsers(sqlSrc, sqlDest)
-        End If
-
-        'Insert the subdivisions
-        If chkSubdiv.Checked Then
-            WriteLogEntry("Converting subdivisions...")
-            ConvertSubdiv(sqlSrc, sqlDest)
-        End If
-
-        'Instruments
-        If chkInst.Checked Then
-            WriteLogEntry("ConvertingInstruments...")
-            ConvertInstruments(sqlSrc, sqlDest)
-        End If
-
-        'Documents, parties, legals
-        If chkDocs.Checked Or chkParties.Checked Or chkLegals.Checked Or chkAssessorNumbers.Checked Then
-            ' These four options share one pass through ConvertDocs. The checkboxes only add log
-            ' entries here.
-            If chkDocs.Checked Then
-                WriteLogEntry("Converting documents...")
+            'Insert the customers
+            If chkCust.Checked Then
+                WriteLogEntry("Converting customers...")
+                ConvertCust(sqlSrc, sqlDest)
             End If
-            If chkParties.Checked Then
-                WriteLogEntry("Converting parties...")
+
+            'Insert the party lookups
+            If chkPartyLookup.Checked Then
+                WriteLogEntry("Converting party lookups...")
+                ConvertPartyLookups(sqlSrc, sqlDest)
             End If
-            If chkLegals.Checked Then
-                WriteLogEntry("Converting legals...")
+
+
+            'Insert the users
+            If chkUsers.Checked Then
+                WriteLogEntry("Converting users...")
+                ConvertUsers(sqlSrc, sqlDest)
             End If
-            If chkAssessorNumbers.Checked Then
-                WriteLogEntry("Converting assessor numbers...")
+
+            'Insert the subdivisions
+            If chkSubdiv.Checked Then
+                WriteLogEntry("Converting subdivisions...")
+                ConvertSubdiv(sqlSrc, sqlDest)
             End If
-            ConvertDocs(sqlSrc, sqlDest)
-        End If
 
-        'Marriage applications
-        If chkMarriage.Checked Then
-            WriteLogEntry("Converting marriage license applications...")
-            ConvertMarriageApps(sqlSrc, sqlDest)
-        End If
+            'Instruments
+            If chkInst.Checked Then
+                WriteLogEntry("ConvertingInstruments...")
+                ConvertInstruments(sqlSrc, sqlDest)
+            End If
 
-        'Related bookpage
-        If chkRelated.Checked Then
-            WriteLogEntry("Converting related docs...")
-            ConvertRelatedDocs(sqlSrc, sqlDest)
-        End If
+            'Documents, parties, legals
+            If chkDocs.Checked Or chkParties.Checked Or chkLegals.Checked Or chkAssessorNumbers.Checked Then
+                ' These four options share one pass through ConvertDocs. The checkboxes only add log
+                ' entries here.
+                If chkDocs.Checked Then
+                    WriteLogEntry("Converting documents...")
+                End If
+                If chkParties.Checked Then
+                    WriteLogEntry("Converting parties...")
+                End If
+                If chkLegals.Checked Then
+                    WriteLogEntry("Converting legals...")
+                End If
+                If chkAssessorNumbers.Checked Then
+                    WriteLogEntry("Converting assessor numbers...")
+                End If
+                ConvertDocs(sqlSrc, sqlDest)
+            End If
+
+            'Marriage applications
+            If chkMarriage.Checked Then
+                WriteLogEntry("Converting marriage license applications...")
+                ConvertMarriageApps(sqlSrc, sqlDest)
+            End If
+
+            'Related bookpage
+            If chkRelated.Checked Then
+                WriteLogEntry("Converting related docs...")
+                ConvertRelatedDocs(sqlSrc, sqlDest)
+            End If
 
 
-        'Images
-        If chkImages.Checked Then
-            WriteLogEntry("Converting images...")
-            ConvertAllImages(sqlSrc, sqlDest)
+            'Images
+            If chkImages.Checked Then
+                WriteLogEntry("Converting images...")
+                ConvertAllImages(sqlSrc, sqlDest)
 
-        End If
+            End If
 
-        WriteLogEntry("End conversion [" & Now.ToShortDateString & " " & Now.ToLongTimeString & "]" & Environment.NewLine & Environment.NewLine)
-        mLogWriter.Flush()
-        mLogWriter.Close()
+            WriteLogEntry("End conversion [" & Now.ToShortDateString & " " & Now.ToLongTimeString & "]" & Environment.NewLine & Environment.NewLine)
+            mLogWriter.Flush()
 
-        UpdateStatus("Conversion complete!", True)
-        Me.Cursor = Cursors.Default
-        SetFormState(True)
+            UpdateStatus("Conversion complete!", True)
+        Finally
+            If mLogWriter IsNot Nothing Then mLogWriter.Close()
+            Me.Cursor = Cursors.Default
+            SetFormState(True)
 
-        'Close the database connections
-        sqlSrc.Close()
-        sqlSrc.Dispose()
-        sqlDest.Close()
-        sqlDest.Dispose()
+            'Close the database connections
+            sqlSrc.Close()
+            sqlSrc.Dispose()
+            sqlDest.Close()
+            sqlDest.Dispose()
+        End Try
 
         MessageBox.Show("Done")
     End Sub

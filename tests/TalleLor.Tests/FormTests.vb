@@ -54,4 +54,17 @@ Public Class FormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFailedRunStillClosesTheLogAndGivesTheFormBack()
+        Using run As New ConversionRun
+            run.Form.txtSrcDatabase.Text = "missing"
+
+            Assert.ThrowsAny(Of Exception)(Sub() run.Convert())
+
+            Assert.StartsWith("Begin conversion [", run.Log)
+            Assert.True(run.Form.btnConvert.Enabled)
+            Assert.Equal(Cursors.Default, run.Form.Cursor)
+        End Using
+    End Sub
+
 End Class
