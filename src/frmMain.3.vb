@@ -171,6 +171,11 @@ Partial Public Class frmMain
 
 
             strState = CStr(reader("STATE") & String.Empty)
+            If strState.Length > 2 Then
+                WriteLogEntry("Truncating State for customer " & strName & ". The database was not using the two letter abbreviaion for this entry: " & strState & ". Please verify the entry in the Customers table.")
+                strState = strState.Substring(0, 2).ToUpper
+            End If
+
             strZip = CStr(reader("POSTALCODE") & String.Empty)
             If strZip.Length > 10 Then
                 WriteLogEntry("Truncating zip code for customer " & strName & ": " & strZip)
@@ -185,8 +190,8 @@ Partial Public Class frmMain
             End If
 
             ' Exactly one of intcredit and intdebit is 1 after this block; any PREPAY value other
-            ' than 1 counts as a debit account.
-            If reader("PREPAY") = 1 Then
+            ' than 1, a null among them, counts as a debit account.
+            If Val(reader("PREPAY") & "") = 1 Then
                 intcredit = 1
                 intdebit = 0
             Else
@@ -289,12 +294,11 @@ Partial Public Class frmMain
 
 
             comSubdivDest.CommandText = strSQL
-            ' A failed insert is ignored without a log entry, and the loop moves on to the next
-            ' lookup.
+            ' A failed insert is logged, and the loop moves on to the next lookup.
             Try
                 comSubdivDest.ExecuteNonQuery()
             Catch ex As Exception
-
+                WriteLogEntry("Exception occurred writing subdivision " & strSubdivision & ": " & ex.Message)
             End Try
 
         Next lookup
@@ -390,8 +394,8 @@ Partial Public Class frmMain
 
         Dim strQty As String = txtQty.Text & String.Empty
 
-        ' Only these three exact spellings mean no limit; "All" goes to Val below.
-        If strQty = "ALL" Or strQty = "all" Or strQty = "*" Then
+        ' "all" in any case, or "*", means no limit.
+        If UCase(strQty) = "ALL" Or strQty = "*" Then
             strQty = String.Empty
         End If
 
@@ -531,9 +535,12 @@ Partial Public Class frmMain
                         intRelatedDocID = intTempDocId
 
                     End If
+                Else
+                    ' With neither a related number nor both book and page there is nothing to link.
+                    Continue For
                 End If
 
-                ' Every related entry adds one row under the parent DocID, whether or not it
+                ' Every other related entry adds one row under the parent DocID, whether or not it
                 ' resolved to a destination document.
                 relatedDocs.Add(New ConversionStorage.Domain.RelatedDocument With {.RelatedDocID = intRelatedDocID, .DocID = intDocID, .RelatedDocNumber = strFldRelatedDoc, .RelatedBook = strFldBook, .RelatedPage = strFldPage})
 
@@ -545,6 +552,10 @@ Partial Public Class frmMain
 
         End While
 
+        reader.Close()
+        comRDBookPLatim.Dispose()
+        comRDUpdate.Dispose()
+        comRDDataSource.Dispose()
     End Sub
 
 

@@ -110,7 +110,7 @@ Partial Public Class frmMain
 
         'Get the number of most current documents to convert.
         qtyString = txtQty.Text + String.Empty
-        If qtyString = "ALL" Or qtyString = "all" Or qtyString = "*" Then
+        If UCase(qtyString) = "ALL" Or qtyString = "*" Then
             qtyString = String.Empty
         End If
         If Not String.IsNullOrEmpty(qtyString) Then
@@ -391,6 +391,7 @@ Partial Public Class frmMain
 
                     'Setup for the second pass
                     remarks = remarksText
+                    recState = String.Empty
                     recZipCode = Strings.Right(remarks, remarks.Length - (remarks.LastIndexOf(" ") + 1))
 
                     'Check if the last word is actually a zip code
@@ -648,6 +649,8 @@ Partial Public Class frmMain
 
                 Catch exs As Exception
                     WriteLogEntry(docnumformatted & "> could not write doc record. Exception: " & exs.Message)
+                    ' Nothing else of this document is written without its record.
+                    Continue Do
 
                 End Try
 
@@ -1008,6 +1011,7 @@ Partial Public Class frmMain
         selDataCmd.Dispose()
         srcCmd.Dispose()
         srcSqlCmd.Dispose()
+        conSrcSql.Close()
         desCmd.Dispose()
 
     End Sub
@@ -1096,7 +1100,7 @@ Partial Public Class frmMain
             srcCmd.Parameters.AddWithValue("@StartID", txtStartID.Text)
         End If
 
-        If qty = "ALL" Or qty = "all" Or qty = "*" Then qty = String.Empty
+        If UCase(qty) = "ALL" Or qty = "*" Then qty = String.Empty
         If Not String.IsNullOrEmpty(qty) Then qty = " Top " & Integer.Parse(qty).ToString()
 
         srcCmd.CommandText = "SELECT" & qty & " * FROM DOCUMENT WHERE DOCUMENTFORMAT LIKE ? AND DOCUMENTTITLE NOT LIKE ? " & queryID & "ORDER BY DOCUMENTID"

@@ -66,6 +66,23 @@ Public Class DocumentConversionTests
     End Sub
 
     <Fact>
+    Public Sub ADocumentWhoseRecordCannotBeWrittenGetsNothingElse()
+        Using run As New ConversionRun
+            run.Execute("destination", "CREATE UNIQUE INDEX uqDocNumber ON Documents (DocNumber)")
+            run.AddDocument(251, IDOC, "DOCUMENTDATA", run.Field("System_ExternalId", "s", "D251"), run.Field("System_DocumentType", "s", "DEED"), run.Field("GrantorName", "s", "FIRST"))
+            run.AddDocument(252, IDOC, "DOCUMENTDATA", run.Field("System_ExternalId", "s", "D251"), run.Field("System_DocumentType", "s", "DEED"), run.Field("GrantorName", "s", "SECOND"))
+
+            run.Convert(run.Form.chkDocs, run.Form.chkParties)
+
+            Assert.Contains("D251> could not write doc record.", run.Log)
+            Assert.Equal({"1|1"}, run.Rows("destination", "SELECT DocID, InstrumentID FROM DocInstruments"))
+            Assert.Equal({"1|251"}, run.Rows("destination", "SELECT DocID, DocumentID FROM ConversionKey"))
+            Assert.Equal({"1|FIRST"}, run.Rows("destination", "SELECT DocID, PartyName FROM Parties"))
+            Assert.Equal(3, run.Rows("destination", "SELECT EventID FROM EventLog").Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReturnCityStateAndZipComeFromTheLastReturnLineThatHoldsThem()
         Using run As New ConversionRun
             run.AddDocument(301, IDOC, "DOCUMENTDATA", run.Field("System_ExternalId", "s", "D301"), run.Field("System_DocumentType", "s", "DEED"),
@@ -85,7 +102,7 @@ Public Class DocumentConversionTests
         Using run As New ConversionRun
             run.AddDocument(401, IDOC, "DOCUMENTDATA", run.Field("System_ExternalId", "s", "2011-000401"), run.Field("System_DocumentType", "s", "DEED"),
                             run.Field("RelatedDocNumber", "s", "2011-000402", "1999-000001"),
-                            run.Field("RelatedBookPage", "s", "12" & Chr(254) & "34", "99" & Chr(254) & "1"))
+                            run.Field("RelatedBookPage", "s", "12" & Chr(254) & "34", "99" & Chr(254) & "1", "77" & Chr(254)))
             run.AddDocument(402, IDOC, "DOCUMENTDATA", run.Field("System_ExternalId", "s", "2011-000402"), run.Field("System_DocumentType", "s", "DEED"),
                             run.Field("Book", "s", "12" & Chr(254) & "34"))
             run.Convert(run.Form.chkDocs)

@@ -10,14 +10,16 @@ Public Class LookupConversionTests
             run.Execute("source", "INSERT INTO ADDRESSBOOK (NAME, ADDRESS1, CITY, STATE, POSTALCODE, ABBREVIATION, ACTIVE) VALUES " &
                         "(?, '1 Oak St', 'Austin', 'TX', '78701', 'TA1', 1), ('O''Neil Title', '2 Elm St', 'Dallas', 'Texas', '75201', 'TA2', 1), ('Closed Co', '', '', 'TX', '', 'TA3', 0)", longName)
             run.Execute("source", "INSERT INTO HOUSEACCOUNT (ID, NAME, STATE, PREPAY, CREDITLIMIT, PHONENUMBER, EMAIL, ACTIVE) VALUES " &
-                        "('H1', 'Prepaid Bank', 'TX', 1, 100, '555-0100', 'bank@example.com', 1), ('H2', 'Billed Firm', 'TX', 0, 0, '555-0101', '', 1)")
+                        "('H1', 'Prepaid Bank', 'TX', 1, 100, '555-0100', 'bank@example.com', 1), ('H2', 'Billed Firm', 'TX', 0, 0, '555-0101', '', 1), " &
+                        "('H3', 'Unflagged Firm', 'Texas', NULL, NULL, NULL, NULL, 1)")
 
             run.Convert(run.Form.chkCust)
 
-            Assert.Equal({longName.Substring(0, 50) & "|TX|0|0|TA1", "O'Neil Title|TE|0|0|TA2", "Prepaid Bank|TX|0|1|H1", "Billed Firm|TX|1|0|H2"},
+            Assert.Equal({longName.Substring(0, 50) & "|TX|0|0|TA1", "O'Neil Title|TE|0|0|TA2", "Prepaid Bank|TX|0|1|H1", "Billed Firm|TX|1|0|H2", "Unflagged Firm|TE|1|0|H3"},
                          run.Rows("destination", "SELECT Name, State, Credit, Debit, ExternalID FROM Customers ORDER BY CustomerID"))
             Assert.Contains("Truncating customer name: " & longName, run.Log)
             Assert.Contains("Truncating State for customer O'Neil Title", run.Log)
+            Assert.Contains("Truncating State for customer Unflagged Firm", run.Log)
         End Using
     End Sub
 
