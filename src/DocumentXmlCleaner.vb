@@ -4,7 +4,7 @@ Imports ConversionStorage.Domain
 
 ''' <summary>
 ''' Turns the fields read from a document's DOCUMENTDATA XML into a DirtyDocument. A field fills the
-''' property that GetVariable (frmMain.2.vb) maps its name to, else the property of its own name;
+''' property that GetVariable (frmMain.Convert.vb) maps its name to, else the property of its own name;
 ''' the party, legal, parcel and related document fields fill the lists, one entry per value. A
 ''' value that will not convert to its property's type is left out and named in ErrorLog.
 ''' </summary>
