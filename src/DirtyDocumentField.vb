@@ -3,7 +3,7 @@ Imports System.Collections.Generic
 Public Class DirtyDocumentField
 
     Private _fieldName As String
-    Private _datatType As ConvertedDataType
+    Private _dataType As ConvertedDataType
     ''' <summary>
     ''' SingleValue reads Count, so Values must not be set to Nothing.
     ''' </summary>
@@ -22,10 +22,10 @@ Public Class DirtyDocumentField
 
     Public Property DataType() As ConvertedDataType
         Get
-            Return _datatType
+            Return _dataType
         End Get
         Set(ByVal value As ConvertedDataType)
-            _datatType = value
+            _dataType = value
         End Set
     End Property
 

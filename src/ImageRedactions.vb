@@ -14,8 +14,8 @@ Public Class ImageRedactions
     ''' </summary>
     Public Sub EmbedRedactions(ByVal filename As String, ByVal rectList As List(Of Rectangle))
         Using controller As AnnotationController = New AnnotationController
-            Dim myNode As RectangleAnnotation
-            Dim br As New AnnotationBrush(Color.Black)
+            Dim annotation As RectangleAnnotation
+            Dim brush As New AnnotationBrush(Color.Black)
             Dim xmp As New XmpFormatter()
             xmp.CreateXmpPacket = True
 
@@ -30,8 +30,8 @@ Public Class ImageRedactions
 
 
             For Each rect As Rectangle In rectList
-                myNode = New RectangleAnnotation(CType(rect, RectangleF), br, Nothing)
-                controller.CurrentLayer.Items.Add(myNode)
+                annotation = New RectangleAnnotation(CType(rect, RectangleF), brush, Nothing)
+                controller.CurrentLayer.Items.Add(annotation)
             Next
 
             ' An empty rectList leaves the file unchanged.
@@ -43,8 +43,8 @@ Public Class ImageRedactions
                 ' The whole file is read into memory and the stream is closed, so Save can rewrite the
                 ' same path afterwards.
                 Using fs As New FileStream(filename, FileMode.Open, FileAccess.ReadWrite)
-                    Using br1 As New BinaryReader(fs)
-                        data = br1.ReadBytes(fs.Length)
+                    Using reader As New BinaryReader(fs)
+                        data = reader.ReadBytes(fs.Length)
                     End Using
                 End Using
 

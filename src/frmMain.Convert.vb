@@ -300,13 +300,13 @@ Partial Public Class frmMain
         Dim insts As New List(Of Instrument)
 
         Dim id As String = String.Empty
-        Dim val As String = String.Empty
+        Dim instrName As String = String.Empty
 
         For Each inst In genAbrv
-            val = inst.Value
-            If val.Length > 50 Then
-                WriteLogEntry("Truncating instrument " & val)
-                val = val.Substring(0, 50)
+            instrName = inst.Value
+            If instrName.Length > 50 Then
+                WriteLogEntry("Truncating instrument " & instrName)
+                instrName = instrName.Substring(0, 50)
             End If
 
             id = inst.Abbreviation
@@ -314,11 +314,11 @@ Partial Public Class frmMain
             ' cut to 10.
             If id.Length > 15 Then
                 ' The log shows the name after it has been cut to 50 characters.
-                WriteLogEntry("Truncating code for instrument " & val & ": " & id)
+                WriteLogEntry("Truncating code for instrument " & instrName & ": " & id)
                 id = id.Substring(0, 15)
             End If
 
-            insts.Add(New Instrument With {.Code = id, .Name = val})
+            insts.Add(New Instrument With {.Code = id, .Name = instrName})
         Next
 
         'Minutes
@@ -330,19 +330,19 @@ Partial Public Class frmMain
         Dim minAbrv = From s In xml.Elements.<subDocTypes>.<subtype> Select Abbreviation = s.Element("abbreviation").Value, Value = s.Element("description").Value
 
         For Each inst In minAbrv
-            val = inst.Value
-            If val.Length > 50 Then
-                WriteLogEntry("Truncating instrument " & val)
-                val = val.Substring(0, 50)
+            instrName = inst.Value
+            If instrName.Length > 50 Then
+                WriteLogEntry("Truncating instrument " & instrName)
+                instrName = instrName.Substring(0, 50)
             End If
 
             id = inst.Abbreviation
             If id.Length > 10 Then
-                WriteLogEntry("Truncating code for instrument " & val & ": " & id)
+                WriteLogEntry("Truncating code for instrument " & instrName & ": " & id)
                 id = id.Substring(0, 10)
             End If
 
-            insts.Add(New Instrument With {.Code = id, .Name = val})
+            insts.Add(New Instrument With {.Code = id, .Name = instrName})
         Next
 
         ' Both lists are stored in a single call, after the general recordings and the minutes

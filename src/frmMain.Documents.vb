@@ -632,7 +632,7 @@ Partial Public Class frmMain
                 If rec Is Nothing = False Then
                     documentFee = Val(rec.Amount & String.Empty)
                     receipts.Add(rec)
-                    DataController.receipt.StoreReceipts(receipts)
+                    DataController.Receipt.StoreReceipts(receipts)
                 End If
 
                 'Retrieve the ID of this new receipt assuming that it exists
@@ -796,7 +796,7 @@ Partial Public Class frmMain
 
                     Dim recitem As New List(Of ReceiptItem)
 
-                    Dim t As New ReceiptItem With
+                    Dim item As New ReceiptItem With
                         {
                            .ReceiptID = receiptId,
                            .DocID = docID,
@@ -804,15 +804,15 @@ Partial Public Class frmMain
                            .ChargeTotal = documentFee
                         }
 
-                    recitem.Add(t)
-                    DataController.receiptitem.StoreReceiptItems(recitem)
+                    recitem.Add(item)
+                    DataController.ReceiptItem.StoreReceiptItems(recitem)
 
                     Dim receiptItemId As Integer
 
                     'Get the ReceiptItem ID in the DB
                     receiptItemId = GetReceiptItemId(conDest, receiptId)
                     Dim transaction As New List(Of Transaction)
-                    Dim t1 As New Transaction With
+                    Dim charge As New Transaction With
                         {
                             .ReceiptID = receiptId,
                             .ReceiptItemID = receiptItemId,
@@ -820,9 +820,9 @@ Partial Public Class frmMain
                             .Amount = documentFee * -1,
                             .PaymentType = "Charge"
                         }
-                    transaction.Add(t1)
+                    transaction.Add(charge)
 
-                    Dim t2 As New Transaction With
+                    Dim cash As New Transaction With
                         {
                             .ReceiptID = receiptId,
                             .ReceiptItemID = receiptItemId,
@@ -830,9 +830,9 @@ Partial Public Class frmMain
                             .Amount = documentFee,
                             .PaymentType = "Cash"
                         }
-                    transaction.Add(t2)
+                    transaction.Add(cash)
 
-                    DataController.transaction.StoreTransactions(transaction)
+                    DataController.Transaction.StoreTransactions(transaction)
 
                 Else
                     WriteLogEntry(docnumformatted & "> no document found. Skipping ReceiptItem and Transaction records.")
@@ -969,7 +969,7 @@ Partial Public Class frmMain
                                  })
                 Next
 
-                DataController.legals.StoreLegals(legals)
+                DataController.Legals.StoreLegals(legals)
 
             End If 'LEGALS1
 
@@ -1001,7 +1001,7 @@ Partial Public Class frmMain
 
                 Next
 
-                DataController.assessorNumber.StoreAssessorNumbers(assessorno)
+                DataController.AssessorNumber.StoreAssessorNumbers(assessorno)
 
             End If 'ASSESSOR NUMBERS1
 
@@ -1024,7 +1024,7 @@ Partial Public Class frmMain
     Private Function ReadDirtyDocument(ByVal selDataCmd As OleDbCommand, ByVal attachID As String) As DirtyDocument
         Dim sqlcmd As String
         Dim docData() As Byte
-        Dim fdi As DirtyDocumentField
+        Dim dirtyDocField As DirtyDocumentField
 
         'Retrieve all of the binary data from both tables
         sqlcmd = "SELECT DOCUMENTDATA FROM DOCUMENTDATA WHERE DOCUMENTID = ? UNION SELECT DOCUMENTDATA FROM DOCUMENTDATA2 WHERE DOCUMENTID = ?;"
@@ -1036,26 +1036,26 @@ Partial Public Class frmMain
         Dim domConverter As New XmlConverter(docData)
 
         'Read the system section of the xml
-        Dim sysrecords = From rec In domConverter.Elements.Elements("system").Elements()
+        Dim systemRecords = From rec In domConverter.Elements.Elements("system").Elements()
                          Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
 
         'Read the user section of the xml
-        Dim queryObject = From rec In domConverter.Elements.Elements("user").Elements()
+        Dim userRecords = From rec In domConverter.Elements.Elements("user").Elements()
                           Select fieldname = rec.Attribute("fieldname").Value, fieldtype = rec.Attribute("fieldtype").Value, fieldvalues = rec.Elements("fieldvalue")
 
         Dim dirtyDocFields As New List(Of DirtyDocumentField)
 
-        For Each rec In sysrecords.Union(queryObject)
+        For Each rec In systemRecords.Union(userRecords)
 
-            fdi = New DirtyDocumentField
-            fdi.DataType = fdi.ConvertDataType(rec.fieldtype)
-            fdi.FieldName = rec.fieldname
+            dirtyDocField = New DirtyDocumentField
+            dirtyDocField.DataType = dirtyDocField.ConvertDataType(rec.fieldtype)
+            dirtyDocField.FieldName = rec.fieldname
 
-            For Each list As XElement In rec.fieldvalues
-                fdi.Values.Add(CStr(list))
+            For Each value As XElement In rec.fieldvalues
+                dirtyDocField.Values.Add(CStr(value))
             Next
 
-            dirtyDocFields.Add(fdi)
+            dirtyDocFields.Add(dirtyDocField)
 
         Next
 

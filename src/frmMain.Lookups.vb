@@ -27,7 +27,7 @@ Partial Public Class frmMain
 
         Dim strSQL As String
 
-        Dim intCreditLimit As Decimal
+        Dim decCreditLimit As Decimal
         Dim intdebit As Integer
         Dim intcredit As Integer
 
@@ -199,7 +199,7 @@ Partial Public Class frmMain
                 intdebit = 1
             End If
 
-            intCreditLimit = Val(reader("CREDITLIMIT") & "")
+            decCreditLimit = Val(reader("CREDITLIMIT") & "")
 
             strDefaultPhone = CStr(reader("PHONENUMBER") & String.Empty)
             strDefaultFax = CStr(reader("FAXNUMBER") & String.Empty)
@@ -354,8 +354,8 @@ Partial Public Class frmMain
     ''' exception stops the run; documents processed before it have already been stored.
     ''' </summary>
     Public Sub ConvertRelatedDocs(ByVal conSrc As OleDbConnection, ByVal conDest As OleDbConnection)
-        Dim comRDBookPLatim As New OleDbCommand
-        Dim comRDUpdate As New OleDbCommand
+        Dim comRDDocuments As New OleDbCommand
+        Dim comRDLookup As New OleDbCommand
         Dim comRDDataSource As New OleDbCommand
         Dim strSQL As String = String.Empty
 
@@ -370,13 +370,13 @@ Partial Public Class frmMain
 
         Dim strStartId As String = String.Empty
 
-        comRDBookPLatim.Connection = conSrc
-        comRDUpdate.Connection = conDest
+        comRDDocuments.Connection = conSrc
+        comRDLookup.Connection = conDest
         comRDDataSource.Connection = conSrc
 
         Dim reader As OleDbDataReader
 
-        Dim dboXMLString As Byte()
+        Dim docXmlData As Byte()
         Dim docXmlconverter As XmlConverter
         Dim cleanedDoc As DirtyDocument
         Dim dirtyDocfieldList As List(Of DirtyDocumentField)
@@ -386,7 +386,7 @@ Partial Public Class frmMain
         If Not String.IsNullOrEmpty(strStartId) Then
             ' OLE DB binds ? placeholders by position, not by name. This is the only ? in the
             ' query, so adding the parameter before the text is set still binds it.
-            comRDBookPLatim.Parameters.AddWithValue("@StartId", strStartId)
+            comRDDocuments.Parameters.AddWithValue("@StartId", strStartId)
             strStartId = "AND DOCUMENTID >= ? "
         Else
             strStartId = String.Empty
@@ -407,8 +407,8 @@ Partial Public Class frmMain
         ' Ordering by DOCUMENTID makes the start ID and quantity pick a contiguous run of IDs. For
         ' example, start 1000 with quantity 50 takes the first 50 IDs at or above 1000.
         strSQL = "SELECT" & strTop & " * FROM DOCUMENT WHERE DOCUMENTFORMAT LIKE 'application/idoc%' AND DOCUMENTTITLE NOT LIKE 'TN%' AND DOCUMENTFORMAT NOT LIKE '%MA' " & strStartId & "ORDER BY DOCUMENTID"
-        comRDBookPLatim.CommandText = strSQL
-        reader = comRDBookPLatim.ExecuteReader
+        comRDDocuments.CommandText = strSQL
+        reader = comRDDocuments.ExecuteReader
 
         While reader.Read
             strDocExternalID = CStr(reader("DOCUMENTID") & String.Empty)
@@ -423,11 +423,11 @@ Partial Public Class frmMain
 
             ' UNION drops identical rows, and ExecuteScalar keeps only the first column of the
             ' first row. If both tables hold different data for one ID, only one blob is used.
-            dboXMLString = CType(comRDDataSource.ExecuteScalar(), Byte())
+            docXmlData = CType(comRDDataSource.ExecuteScalar(), Byte())
 
-            docXmlconverter = New XmlConverter(dboXMLString)
+            docXmlconverter = New XmlConverter(docXmlData)
 
-            Dim smartExport = From x In docXmlconverter.Elements.Elements("system").Elements Select fieldname = x.Attribute("fieldname").Value,
+            Dim systemExport = From x In docXmlconverter.Elements.Elements("system").Elements Select fieldname = x.Attribute("fieldname").Value,
                               fieldtype = x.Attribute("fieldtype").Value, fieldvalues = x.Elements("fieldvalue")
 
             Dim userExport = From x In docXmlconverter.Elements.Elements("user").Elements Select fieldname = x.Attribute("fieldname").Value,
@@ -438,7 +438,7 @@ Partial Public Class frmMain
 
             ' None of the anonymous-type properties are declared Key, so Union compares them by
             ' reference and keeps every field from both the system and user groups.
-            For Each collection In smartExport.Union(userExport)
+            For Each collection In systemExport.Union(userExport)
 
                 Dim dirtyDocField As New DirtyDocumentField
                 dirtyDocField.DataType = dirtyDocField.ConvertDataType(collection.fieldtype)
@@ -504,16 +504,16 @@ Partial Public Class frmMain
                     ' Book and page are looked up only when there is no related number, and both
                     ' must be non-empty.
                     strSQL = "SELECT DocID FROM DocInstruments WHERE Book = ? AND Page = ?"
-                    comRDUpdate.CommandText = strSQL
-                    ' comRDUpdate is shared across related entries, so earlier parameters must be
+                    comRDLookup.CommandText = strSQL
+                    ' comRDLookup is shared across related entries, so earlier parameters must be
                     ' cleared first.
-                    comRDUpdate.Parameters.Clear()
-                    comRDUpdate.Parameters.AddWithValue("@Book", strRelatedBook)
-                    comRDUpdate.Parameters.AddWithValue("@Page", strRelatedPage)
+                    comRDLookup.Parameters.Clear()
+                    comRDLookup.Parameters.AddWithValue("@Book", strRelatedBook)
+                    comRDLookup.Parameters.AddWithValue("@Page", strRelatedPage)
 
                     ' No matching row returns Nothing, which becomes "" and then 0 through Val, so
                     ' 0 always means not found.
-                    Dim intTempDocId As Integer = CInt(Val(comRDUpdate.ExecuteScalar() & String.Empty))
+                    Dim intTempDocId As Integer = CInt(Val(comRDLookup.ExecuteScalar() & String.Empty))
 
                     If intTempDocId = 0 Then
 
@@ -548,13 +548,13 @@ Partial Public Class frmMain
 
             ' The related rows are stored once per document, after all of its entries have been
             ' gathered.
-            DataController.relatedDocs.StoreRelatedDocs(relatedDocs)
+            DataController.RelatedDocs.StoreRelatedDocs(relatedDocs)
 
         End While
 
         reader.Close()
-        comRDBookPLatim.Dispose()
-        comRDUpdate.Dispose()
+        comRDDocuments.Dispose()
+        comRDLookup.Dispose()
         comRDDataSource.Dispose()
     End Sub
 
