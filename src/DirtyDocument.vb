@@ -450,10 +450,8 @@ Public Class DirtyDocument
 
     Public Property CeremonyDate() As Date?
         Get
-            ' CDate on a Date? that has a value unwraps it, and the Return rewraps it. The result
-            ' is therefore the stored value unchanged.
             If _ceremonyDate.HasValue Then
-                Return CDate(_ceremonyDate)
+                Return _ceremonyDate
             Else
                 Return Nothing
             End If
@@ -677,7 +675,7 @@ Public Class DirtyDocument
     Public Property GroomDOB() As Date?
         Get
             If _groomDOB.HasValue Then
-                Return CDate(_groomDOB)
+                Return _groomDOB
             Else
                 Return Nothing
             End If
@@ -693,8 +691,6 @@ Public Class DirtyDocument
     Public Property BrideDOB() As Date?
         Get
             If _brideDOB.HasValue Then
-                ' This returns the field directly, while the other date getters use CDate. Both
-                ' give the same value.
                 Return _brideDOB
             Else
                 Return Nothing
@@ -711,7 +707,7 @@ Public Class DirtyDocument
     Public Property GroomDivorceDate() As Date?
         Get
             If _groomDivorceDate.HasValue Then
-                Return CDate(_groomDivorceDate)
+                Return _groomDivorceDate
             Else
                 Return Nothing
             End If
@@ -727,7 +723,7 @@ Public Class DirtyDocument
     Public Property BrideDivorceDate() As Date?
         Get
             If _brideDivorceDate.HasValue Then
-                Return CDate(_brideDivorceDate)
+                Return _brideDivorceDate
             Else
                 Return Nothing
             End If

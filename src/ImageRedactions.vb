@@ -30,7 +30,7 @@ Public Class ImageRedactions
 
 
             For Each rect As Rectangle In rectList
-                annotation = New RectangleAnnotation(CType(rect, RectangleF), brush, Nothing)
+                annotation = New RectangleAnnotation(rect, brush, Nothing)
                 controller.CurrentLayer.Items.Add(annotation)
             Next
 

@@ -26,27 +26,21 @@ Public Class XmlConverter
 
     Private Function ToQueryable(ByVal xmlitem As Byte()) As IQueryable(Of XElement)
 
-        Try
-            Dim xdoc As XDocument
+        Dim xdoc As XDocument
 
-            Dim xmlms As MemoryStream = New MemoryStream(xmlitem)
+        Dim xmlms As MemoryStream = New MemoryStream(xmlitem)
 
-            Dim myReader As XmlReader = System.Xml.XmlReader.Create(xmlms)
+        Dim myReader As XmlReader = System.Xml.XmlReader.Create(xmlms)
 
-            xdoc = XDocument.Load(myReader)
+        xdoc = XDocument.Load(myReader)
 
-            ' A loaded document has exactly one root element, so this query holds one item.
-            Dim queryableData = xdoc.Elements().AsQueryable()
+        ' A loaded document has exactly one root element, so this query holds one item.
+        Dim queryableData = xdoc.Elements().AsQueryable()
 
-            Dim xmlParam As ParameterExpression = Expression.Parameter(GetType(XElement), "xml")
+        Dim xmlParam As ParameterExpression = Expression.Parameter(GetType(XElement), "xml")
 
-            ' An identity projection; elements come through unchanged.
-            Dim select123 = queryableData.[Select](Of XElement)(Expression.Lambda(Of Func(Of XElement, XElement))(xmlParam, New ParameterExpression() {xmlParam}))
-            Return select123
-
-        Catch
-            Throw
-        End Try
+        ' An identity projection; elements come through unchanged.
+        Return queryableData.[Select](Of XElement)(Expression.Lambda(Of Func(Of XElement, XElement))(xmlParam, New ParameterExpression() {xmlParam}))
 
     End Function
 

@@ -79,7 +79,7 @@ Partial Public Class frmMain
                 ' Drops the last three characters before trimming, so "2010-01-05 09:30:00.000"
                 ' becomes "2010-01-05 09:30:00." A value shorter than three characters makes
                 ' Substring throw.
-                value = Trim(value.Substring(0, value.Length - 3)).ToString
+                value = Trim(value.Substring(0, value.Length - 3))
             Case "n"
                 ' Val reads leading digits and returns 0 when there are none, so "12abc" becomes
                 ' "12" and an empty value becomes "0".
