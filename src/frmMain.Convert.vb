@@ -156,11 +156,11 @@ Partial Public Class frmMain
         Dim SrcDB As String = txtSrcDatabase.Text
         Dim DestServer As String = txtDestServer.Text
         Dim DestDB As String = txtDestDatabase.Text
-        Dim SrcFnStr As String
+        Dim srcSTR As String
         Dim LogLoc As String
 
         'Create the source connection string
-        SrcFnStr = Replace(Replace(SQL_CONSTR, "[database]", SrcDB), "[server]", SrcServer)
+        srcSTR = Replace(Replace(SQL_CONSTR, "[database]", SrcDB), "[server]", SrcServer)
 
         'Create the destination connection string
         destSTR = Replace(Replace(SQL_CONSTR, "[database]", DestDB), "[server]", DestServer)
@@ -185,7 +185,7 @@ Partial Public Class frmMain
             WriteLogEntry("Begin conversion [" & Now.ToShortDateString & " " & Now.ToLongTimeString & "]")
 
             'Open the database connections
-            sqlSrc.ConnectionString = SrcFnStr
+            sqlSrc.ConnectionString = srcSTR
             sqlSrc.Open()
             sqlDest.ConnectionString = destSTR
             sqlDest.Open()
